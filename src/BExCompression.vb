@@ -50,17 +50,17 @@ Public Class BExCompression
         Try
             ' Bad Base64 or non-GZip data ends in the Catch, so an empty result cannot be told
             ' apart from empty input.
-            Dim iCompressedDataStream As Byte() = Convert.FromBase64String(iString)
-            Using gs As New GZipStream(New MemoryStream(iCompressedDataStream), CompressionMode.Decompress)
+            Dim compressedBytes As Byte() = Convert.FromBase64String(iString)
+            Using gs As New GZipStream(New MemoryStream(compressedBytes), CompressionMode.Decompress)
                 Dim buffer As Byte() = New Byte(4095) {}
-                Using AnalysisPath As New MemoryStream()
+                Using mso As New MemoryStream()
                     Dim readBytes As Integer
                     Do
                         readBytes = gs.Read(buffer, 0, 4096)
-                        If readBytes > 0 Then AnalysisPath.Write(buffer, 0, readBytes)
+                        If readBytes > 0 Then mso.Write(buffer, 0, readBytes)
                     Loop While readBytes > 0
                     ' Must be the encoding used in Compress, or the text comes back garbled.
-                    Return iEncoding.GetString(AnalysisPath.ToArray())
+                    Return iEncoding.GetString(mso.ToArray())
                 End Using
             End Using
         Catch ex As Exception
