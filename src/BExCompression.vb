@@ -56,7 +56,7 @@ Public Class BExCompression
                 Using mso As New MemoryStream()
                     Dim readBytes As Integer
                     Do
-                        readBytes = gs.Read(buffer, 0, 4096)
+                        readBytes = gs.Read(buffer, 0, buffer.Length)
                         If readBytes > 0 Then mso.Write(buffer, 0, readBytes)
                     Loop While readBytes > 0
                     ' Must be the encoding used in Compress, or the text comes back garbled.
